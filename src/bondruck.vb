@@ -43,7 +43,7 @@ Public Class bondruck
     End Function
     Public Function character(param As Integer) As String
         Dim number As Integer = param
-        Return Chr(27) + "t" + Chr(number)
+        Return Chr(27) + "t" + Chr(number Mod 256)
     End Function
 
     Public Function Cut(param As Integer) As String
