@@ -92,8 +92,8 @@ Public Class bondruck
 
     End Function
 
-    Private Function logo(i As Integer) As String
-
+    Public Function logo(i As Integer) As String
+        Return Chr(28) + "p" + Chr(i) + Chr(0)
     End Function
 
     Private Shared Function Zeroleft(ByVal retStr As String, ByVal HM As Integer) As String

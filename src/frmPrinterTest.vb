@@ -347,8 +347,10 @@ Public Class frmPrinterTest
                 erg = bon.init & bon.drawerkick(0)
                 Return erg
             Case "PrintLogo1"
+                erg = bon.init & bon.logo(1)
                 Return erg
             Case "PrintLogo2"
+                erg = bon.init & bon.logo(2)
                 Return erg
             ' The method name must match a case label exactly, since this Select compares strings.
             ' A misspelt or unknown name returns an empty string and nothing is printed.

@@ -90,6 +90,9 @@ Public Class PrinterTests
         AssertPrints(form.btnSpecial, combined)
         AssertPrints(form.btnCodePageEpson20, CodePageJob(1, 20))
         AssertPrints(form.btnCodePageEpson255, CodePageJob(1, 255))
+        AssertPrints(form.btnCodePageEpson999, CodePageJob(255, 999))
+        AssertPrints(form.btnPrintLogo1, Bytes(ESC, "@", 28, "p", 1, 0))
+        AssertPrints(form.btnPrintLogo2, Bytes(ESC, "@", 28, "p", 2, 0))
     End Sub
 
     <Fact>
