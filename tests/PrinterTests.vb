@@ -95,25 +95,32 @@ Public Class PrinterTests
         AssertPrints(form.btnPrintLogo2, Bytes(ESC, "@", 28, "p", 2, 0))
     End Sub
 
+    ''' <summary>
+    ''' Runs action and returns the text of the message box that it shows, or Nothing. The box is
+    ''' modal: a timer on this thread ticks inside its loop, reads its text (a field of Mono's
+    ''' message box form) and closes it.
+    ''' </summary>
+    Private Shared Function MessageShownBy(action As Action) As String
+        Dim shown As String = Nothing
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(open) open.GetType().Name = "MessageBoxForm").ToArray()
+                        shown = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                        box.Close()
+                    Next
+                End Sub
+            timer.Start()
+            action()
+        End Using
+        Return shown
+    End Function
+
     <Fact>
     Public Sub PrintButtonWithoutPrinterShowsPromptAndPrintsNothing()
         Dim form = ShownForm()
         form.cbPrinter.SelectedIndex = -1
-        Dim prompt As String = Nothing
-        ' The message box is modal: a timer on this thread ticks inside its loop, reads its text
-        ' (a field of Mono's message box form) and closes it.
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                timer.Stop()
-                For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(open) open IsNot form).ToArray()
-                    prompt = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
-                    box.Close()
-                Next
-            End Sub
-        timer.Start()
-        form.btnFeedCut.PerformClick()
-        Assert.Equal("Bitte Drucker auswählen!", prompt)
+        Assert.Equal("Bitte Drucker auswählen!", MessageShownBy(AddressOf form.btnFeedCut.PerformClick))
         ' Jobs reach the printer in order: had the click printed, its bytes would come first.
         form.cbPrinter.SelectedItem = "Bondrucker"
         AssertPrints(form.btnInit, Bytes(ESC, "@"))
@@ -124,5 +131,29 @@ Public Class PrinterTests
         Dim bon As New bondruck
         Assert.Equal(Chr(29) & "HB00000042" & vbNullChar & vbCrLf & "00000042" & vbLf, bon.barcode("42"))
         Assert.Equal(Chr(29) & "HB12345678" & vbNullChar & vbCrLf & "12345678" & vbLf, bon.barcode("1234567890"))
+    End Sub
+
+    <Fact>
+    Public Sub BarcodePrintStoresAndReturnsTheReceiptCode()
+        Const ConnectionString = "Server=127.0.0.1,1433;User ID=test;Password=test"
+        HardwareTestApplication.My.MyProject.Forms.frmPrinterTest.connstring = ConnectionString
+        Using conn As New SqlConnection(ConnectionString)
+            conn.Open()
+            Dim insert As New SqlCommand("delete from receipt where id = @id; insert into receipt (id, [timestamp]) values (@id, @stamp)", conn)
+            insert.Parameters.AddWithValue("@id", 7)
+            insert.Parameters.AddWithValue("@stamp", "2026-12-15 09:05:03")
+            insert.ExecuteNonQuery()
+            Dim bon As New bondruck
+            Dim code As String = Nothing
+            Assert.Null(MessageShownBy(Sub() code = bon.barcodeprint(7)))
+            Assert.Equal("151220269537", code)
+            Dim read As New SqlCommand("select safetycode from receipt where id = @id", conn)
+            read.Parameters.AddWithValue("@id", 7)
+            Assert.Equal(code, read.ExecuteScalar())
+            ' A receipt that is not there: the error is shown and no code comes back.
+            code = "none"
+            Assert.NotNull(MessageShownBy(Sub() code = bon.barcodeprint(-7)))
+            Assert.Null(code)
+        End Using
     End Sub
 End Class
