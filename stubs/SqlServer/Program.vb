@@ -245,13 +245,13 @@ Module Program
                 command.Parameters.AddWithValue(parameter.Key, parameter.Value)
             Next
             Using reader = command.ExecuteReader()
-                Dim results = 0
-                Do While reader.FieldCount > 0
-                    WriteResult(w, reader, inner)
-                    results += 1
-                    If Not reader.NextResult() Then Exit Do
-                Loop
-                If results = 0 Then WriteDone(w, inner, DoneCount Or DoneMore, 0, reader.RecordsAffected)
+                If reader.FieldCount = 0 Then
+                    WriteDone(w, inner, DoneCount Or DoneMore, 0, reader.RecordsAffected)
+                Else
+                    Do
+                        WriteResult(w, reader, inner)
+                    Loop While reader.NextResult()
+                End If
             End Using
         End Using
         WriteDone(w, last, 0, 0, 0)
