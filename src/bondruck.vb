@@ -132,20 +132,23 @@ Public Class bondruck
             conn.Open()
             da.Fill(ds, "tables")
             barcodedatetime = CDate(ds.Tables("tables").Rows(0)("timestamp"))
-            barcodeday = barcodedatetime.Day
-            barcodemonth = barcodedatetime.Month
-            barcodeyear = barcodedatetime.Year
-            barcodehour = barcodedatetime.Hour
-            barcodeminute = barcodedatetime.Minute
-            barcodeseconds = barcodedatetime.Second
+            barcodeday = barcodedatetime.Day.ToString("00")
+            barcodemonth = barcodedatetime.Month.ToString("00")
+            barcodeyear = barcodedatetime.Year.ToString("0000")
+            barcodehour = barcodedatetime.Hour.ToString("00")
+            barcodeminute = barcodedatetime.Minute.ToString("00")
+            barcodeseconds = barcodedatetime.Second.ToString("00")
             barcodeid = recid
             string2hash = barcodeday & barcodemonth & barcodeyear & barcodehour & barcodeminute & barcodeseconds & barcodeid
+            If My.Settings.SafetyCodeKey = "" Then Throw New InvalidOperationException("Kein Schlüssel für den Sicherheitscode eingestellt (SafetyCodeKey)")
+            Dim hmac As New System.Security.Cryptography.HMACSHA256(System.Text.Encoding.UTF8.GetBytes(My.Settings.SafetyCodeKey))
+            Dim hashed As String = Convert.ToBase64String(hmac.ComputeHash(System.Text.Encoding.UTF8.GetBytes(string2hash)))
             sqlupdate = " Update receipt set safetycode = @securehash where id = @recid"
             Dim cmd As New SqlCommand(sqlupdate, conn)
-            cmd.Parameters.AddWithValue("@securehash", string2hash)
+            cmd.Parameters.AddWithValue("@securehash", hashed)
             cmd.Parameters.AddWithValue("@recid", recid)
             cmd.ExecuteNonQuery()
-            securehash = string2hash
+            securehash = hashed
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally

@@ -137,6 +137,7 @@ Public Class PrinterTests
     Public Sub BarcodePrintStoresAndReturnsTheReceiptCode()
         Const ConnectionString = "Server=127.0.0.1,1433;User ID=test;Password=test"
         HardwareTestApplication.My.MyProject.Forms.frmPrinterTest.connstring = ConnectionString
+        HardwareTestApplication.My.MySettings.Default("SafetyCodeKey") = "test key"
         Using conn As New SqlConnection(ConnectionString)
             conn.Open()
             Dim insert As New SqlCommand("delete from receipt where id = @id; insert into receipt (id, [timestamp]) values (@id, @stamp)", conn)
@@ -146,7 +147,10 @@ Public Class PrinterTests
             Dim bon As New bondruck
             Dim code As String = Nothing
             Assert.Null(MessageShownBy(Sub() code = bon.barcodeprint(7)))
-            Assert.Equal("151220269537", code)
+            ' Each field of the time stamp padded, then the id, under the key's HMAC-SHA256.
+            Using hmac As New Security.Cryptography.HMACSHA256(Text.Encoding.UTF8.GetBytes("test key"))
+                Assert.Equal(Convert.ToBase64String(hmac.ComputeHash(Text.Encoding.UTF8.GetBytes("151220260905037"))), code)
+            End Using
             Dim read As New SqlCommand("select safetycode from receipt where id = @id", conn)
             read.Parameters.AddWithValue("@id", 7)
             Assert.Equal(code, read.ExecuteScalar())
