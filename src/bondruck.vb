@@ -4,51 +4,42 @@ Public Class bondruck
         Return vbLf
     End Function
     Public Function printmode(param As Integer) As String
-        Dim number As String = param
 
-        Return Chr(27) + "!" + Chr(number)
+        Return Chr(27) + "!" + Chr(param)
     End Function
     Public Function printreserve(param As Integer) As String
-        Dim number As String = param
-        Return Chr(29) + "B" + Chr(number)
+        Return Chr(29) + "B" + Chr(param)
 
     End Function
     Public Function init() As String
         Return Chr(27) + "@"
     End Function
     Public Function strike(param As Integer) As String
-        Dim number As Integer = param
-        Return Chr(27) + "G" + Chr(number)
+        Return Chr(27) + "G" + Chr(param)
     End Function
     Public Function font(param As Integer) As String
-        Dim number As Integer = param
-        Return Chr(27) + "M" + Chr(number)
+        Return Chr(27) + "M" + Chr(param)
 
     End Function
     Public Function just(param As Integer) As String
-        Dim number As Integer = param
-        Return Chr(27) + "a" + Chr(number)
+        Return Chr(27) + "a" + Chr(param)
 
     End Function
     Public Function printfeed(param As Integer) As String
-        Dim number As Integer = param
-        Return Chr(27) + "d" + Chr(number)
+        Return Chr(27) + "d" + Chr(param)
     End Function
     Public Function printcut() As String
         Return Chr(29) + "VB" + vbNullChar
     End Function
     Public Function drawerkick(param As Integer) As String
-        Dim number As Integer = param
-        Return Chr(27) + "p" + Chr(number)
+        Return Chr(27) + "p" + Chr(param)
     End Function
     Public Function character(param As Integer) As String
-        Dim number As Integer = param
-        Return Chr(27) + "t" + Chr(number Mod 256)
+        Return Chr(27) + "t" + Chr(param Mod 256)
     End Function
 
     Public Function Cut(param As Integer) As String
-        Dim number As Integer = param
-        Return Chr(29) + "V" + Chr(number)
+        Return Chr(29) + "V" + Chr(param)
     End Function
     Public Function barcode(ByVal barcodeinfo As String) As String
         barcodeinfo = Zeroleft(barcodeinfo, 8)
