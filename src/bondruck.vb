@@ -54,13 +54,8 @@ Public Class bondruck
 
     Public Function barcode2dTest(ByVal barcodeinfo As String) As String
 
-        Dim ESC As String = Convert.ToString(Chr(27))
-        Dim CODEA As String = Convert.ToString(Chr(29))
+        Dim ESC As String = Chr(27)
         Dim ESCa1 As String = ESC + "a" + Chr(1)
-        Dim ESCa0 As String = ESC + "a" + Chr(0)
-        Dim ESCE1 As String = ESC + "E" + Chr(1)
-        Dim ESCE0 As String = ESC + "E" + Chr(0)
-        Dim ESCd1 As String = ESC + "d" + Chr(1) + CODEA + "VB"
         Dim ESCinit As String = ESC + "@"
 
         Dim retstring As String = ""
