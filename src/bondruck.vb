@@ -82,17 +82,17 @@ Public Class bondruck
         Return Chr(28) + "p" + Chr(i) + Chr(0)
     End Function
 
-    Private Shared Function Zeroleft(ByVal retStr As String, ByVal HM As Integer) As String
-        If retStr.Length < HM Then
-            Do Until retStr.Length >= HM
+    Private Shared Function Zeroleft(ByVal retStr As String, ByVal length As Integer) As String
+        If retStr.Length < length Then
+            Do Until retStr.Length >= length
                 retStr = "0" + retStr
             Loop
         End If
-        If retStr.Length = HM Then
+        If retStr.Length = length Then
             retStr = retStr
         End If
-        If retStr.Length > HM Then
-            retStr = retStr.Substring(0, HM)
+        If retStr.Length > length Then
+            retStr = retStr.Substring(0, length)
         End If
         Return retStr
     End Function
@@ -142,31 +142,31 @@ Public Class bondruck
         End Try
         Return securehash
     End Function
-    Private Shared Function SpaceRight(ByVal retStr As String, ByVal HM As Integer) As String
-        If retStr.Length < HM Then
-            Do Until retStr.Length >= HM
+    Private Shared Function SpaceRight(ByVal retStr As String, ByVal length As Integer) As String
+        If retStr.Length < length Then
+            Do Until retStr.Length >= length
                 retStr &= " "
             Loop
         End If
-        If retStr.Length = HM Then
+        If retStr.Length = length Then
             retStr = retStr
         End If
-        If retStr.Length > HM Then
-            retStr = retStr.Substring(0, HM)
+        If retStr.Length > length Then
+            retStr = retStr.Substring(0, length)
         End If
         Return retStr
     End Function
-    Private Shared Function SpaceLeft(ByVal retStr As String, ByVal HM As Integer) As String
-        If retStr.Length < HM Then
-            Do Until retStr.Length >= HM
+    Private Shared Function SpaceLeft(ByVal retStr As String, ByVal length As Integer) As String
+        If retStr.Length < length Then
+            Do Until retStr.Length >= length
                 retStr = " " & retStr
             Loop
         End If
-        If retStr.Length = HM Then
+        If retStr.Length = length Then
             retStr = retStr
         End If
-        If retStr.Length > HM Then
-            retStr = retStr.Substring(0, HM)
+        If retStr.Length > length Then
+            retStr = retStr.Substring(0, length)
         End If
         Return retStr
     End Function
