@@ -7,7 +7,7 @@ Public Class bondruck
 
         Return Chr(27) + "!" + Chr(param)
     End Function
-    Public Function printreserve(param As Integer) As String
+    Public Function printreverse(param As Integer) As String
         Return Chr(29) + "B" + Chr(param)
 
     End Function
